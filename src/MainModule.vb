@@ -35,7 +35,7 @@ Module MainModule
 
             For Each queryObj As ManagementObject In searcher.Get()
 
-                If queryObj("Name").ToString().ToUpper().Contains("(COM") Then
+                If queryObj("Name") IsNot Nothing AndAlso queryObj("Name").ToString().ToUpper().Contains("(COM") Then
 
                     Dim originalValue As String = queryObj("Name").ToString()
                     Dim COMN As String

@@ -18,6 +18,11 @@ Public Class MainModuleTests
     End Sub
 
     <Fact>
+    Sub SkipsDevicesWithoutAName()
+        Assert.Equal("COM3;COM12", Run("CTI Comet USB COM Port (COM3)", "", "CTI Comet USB COM Port (COM12)"))
+    End Sub
+
+    <Fact>
     Sub KeepsTheCometPortsGatheredBeforeTheQueryFails()
         Assert.Equal("COM3", Run("CTI Comet USB COM Port (COM3)", "USB Serial Port (COM7)",
                                  "Modem (COM7)", "CTI Comet USB COM Port (COM12)"))

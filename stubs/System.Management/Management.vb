@@ -1,5 +1,6 @@
 ' Stands in for WMI, which only Windows has: a query is answered with one device a line of the
-' text file named by the environment variable WMI_PNPENTITY, the line being the device's Name.
+' text file named by the environment variable WMI_PNPENTITY, the line being the device's Name and an
+' empty line a device without one.
 Public Class ManagementObjectSearcher
 
     Public Sub New(scope As String, query As String)
@@ -7,7 +8,7 @@ Public Class ManagementObjectSearcher
 
     Public Function [Get]() As ManagementObject()
         Return IO.File.ReadAllLines(Environment.GetEnvironmentVariable("WMI_PNPENTITY")).
-            Select(Function(line) New ManagementObject(line)).ToArray()
+            Select(Function(line) New ManagementObject(If(line = "", Nothing, line))).ToArray()
     End Function
 End Class
 
