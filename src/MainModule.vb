@@ -6,8 +6,7 @@ Module MainModule
 
     Sub Main()
 
-        Dim comInfo As Dictionary(Of String, String) = New Dictionary(Of String, String)
-        comInfo = findCOM()
+        Dim comInfo As Dictionary(Of String, String) = findCOM()
 
         Dim forOutput As String = ""
         Dim position = 0
